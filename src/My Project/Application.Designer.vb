@@ -1,0 +1,12 @@
+Namespace My
+
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.PetMonitor_v2.Form1
+        End Sub
+
+    End Class
+
+End Namespace
