@@ -337,7 +337,7 @@ Public Class Form1
             ' The padding keeps the fixed columns the readers expect: 4 step digits plus 20 spaces
             ' puts barks at column 24, and 8 bark digits plus 20 spaces puts the stamp at column
             ' 52. A step total above 9999 prints more digits and moves the later columns.
-            Dim adjLine = adjSteps.ToString("0000") + "                    " + adjBarks.ToString("00000000") + "                    " + LastDate + vbCr
+            Dim adjLine = adjSteps.ToString("0000") + "                    " + adjBarks.ToString("00000000") + "                    " + LastDate + vbCrLf
             DataLogBox.AppendText(adjLine)
         End If
 
