@@ -23,13 +23,18 @@ Public NotInheritable Class Board
                                              End Sub
         Script.Start()
         Script.BeginErrorReadLine()
-        Assert.True(Until(Function() File.Exists(Port) AndAlso (Not synergy OrElse File.Exists(SynergyLink)), 60), "the board stand-in did not start")
+        Assert.True(Until(Function() File.Exists(Port) AndAlso (Not synergy OrElse File.Exists(SynergyLink)) AndAlso
+                                     Reports().Any(Function(line) line.StartsWith("board ready")), 60), "the board stand-in did not start")
     End Sub
 
     ''' <summary>The commands the board has got, in order.</summary>
     Public Function Commands() As List(Of String)
+        Return Reports().Where(Function(line) line.StartsWith("command: ")).Select(Function(line) line.Substring(9)).ToList()
+    End Function
+
+    Private Function Reports() As String()
         SyncLock Reported
-            Return Reported.Where(Function(line) line.StartsWith("command: ")).Select(Function(line) line.Substring(9)).ToList()
+            Return Reported.ToArray()
         End SyncLock
     End Function
 

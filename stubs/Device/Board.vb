@@ -22,6 +22,7 @@ Module Board
 
     Sub Main(args() As String)
         LoadState(args(0))
+        Console.Error.WriteLine("board ready, state from " & args(0))
         Output = Console.OpenStandardOutput()
         Dim input As Stream = Console.OpenStandardInput()
         Dim line As New StringBuilder
