@@ -58,6 +58,7 @@ Public Class Form1
 
 
             'Write command to Pet Monitor
+            ShowSettingsBox.Clear()
             SerialPort1.Write(CMDs.GetValue(0) & vbCr)
             ' The flags switch to ShowdT before GetDateTime, so the #get-dt reply goes to
             ' TempBufferBox and the #show reply stays in ShowSettingsBox.
@@ -80,6 +81,7 @@ Public Class Form1
             ShowdT = False
             ShowSettings = False
             ShowVer = True
+            MonitorVersion.Clear()
             SerialPort1.Write(CMDs.GetValue(9) & vbCr)
             wait(1)
             ShowVer = False
@@ -95,9 +97,10 @@ Public Class Form1
                 Me.Text = "Pet Monitor V2.00  -  Firmware Version: " & "1"
             End If
 
-        Catch ex As System.IO.IOException
+        Catch ex As Exception
 
-            ' Only IOException is caught here. The app restarts to get back its first layout.
+            ' A port that can't be opened or a reply that can't be read is shown. The app restarts
+            ' to get back its first layout.
             MessageBox.Show("An error occurred with Synergy Serial Port: " & ex.Message)
             Application.Restart()
         End Try
@@ -139,8 +142,8 @@ Public Class Form1
     ''' <summary>
     ''' Runs first on the serial thread and then again on the UI thread through Invoke, which blocks
     ''' until the UI thread takes the call. Each chunk goes to every box whose Show flag is set, so
-    ''' the flags must be set before a command is written. The settings, date-time and version boxes
-    ''' keep only the last chunk, because Text is replaced.
+    ''' the flags must be set before a command is written. A reply may come in several chunks, so the
+    ''' settings, date-time and version boxes add each chunk and are cleared before their command.
     ''' </summary>
     Private Sub ReceivedText(ByVal [text] As String)
 
@@ -165,7 +168,7 @@ Public Class Form1
                 Dim x As New SetTextCallback(AddressOf ReceivedText)
                 Me.Invoke(x, New Object() {(text)})
             Else
-                Me.ShowSettingsBox.Text = [text]
+                Me.ShowSettingsBox.AppendText([text])
 
             End If
         End If
@@ -176,7 +179,7 @@ Public Class Form1
                 Dim x As New SetTextCallback(AddressOf ReceivedText)
                 Me.Invoke(x, New Object() {(text)})
             Else
-                Me.TempBufferBox.Text = [text]
+                Me.TempBufferBox.AppendText([text])
 
             End If
         End If
@@ -187,7 +190,7 @@ Public Class Form1
                 Dim x As New SetTextCallback(AddressOf ReceivedText)
                 Me.Invoke(x, New Object() {(text)})
             Else
-                Me.MonitorVersion.Text = [text]
+                Me.MonitorVersion.AppendText([text])
 
             End If
         End If
@@ -198,7 +201,9 @@ Public Class Form1
         ShowSettings = True
         ShowLog = False
         ShowdT = False
+        ShowSettingsBox.Clear()
         SerialPort1.Write(CMDs.GetValue(0) & vbCr)
+        wait(1)
 
         data = ShowSettingsBox.Lines(0)
         PetHeightBox.Text = Trim(data.Substring(data.IndexOf(":") + 1, (data.Length - (data.IndexOf(":") + 1))))
@@ -216,6 +221,7 @@ Public Class Form1
         ShowLog = False
         ShowdT = False
 
+        ShowSettingsBox.Clear()
         SerialPort1.Write(CMDs.GetValue(0) & vbCr)
     End Sub
     Private Sub SetWeightButton_Click(sender As Object, e As EventArgs) Handles SetWeightButton.Click
@@ -226,6 +232,7 @@ Public Class Form1
         ShowLog = False
         ShowdT = False
 
+        ShowSettingsBox.Clear()
         SerialPort1.Write(CMDs.GetValue(0) & vbCr)
     End Sub
 
@@ -235,6 +242,7 @@ Public Class Form1
         ShowSettings = True
         ShowLog = False
         ShowdT = False
+        ShowSettingsBox.Clear()
         SerialPort1.Write(CMDs.GetValue(0) & vbCr)
         DataLogBox.Clear()
 
@@ -250,6 +258,7 @@ Public Class Form1
             ShowLog = False
             ShowdT = False
 
+            ShowSettingsBox.Clear()
             SerialPort1.Write(CMDs.GetValue(0) & vbCr)
         Else
             MsgBox("Invalid value: " & VocalThresholdBox.Text)
@@ -433,6 +442,7 @@ Public Class Form1
         ' Exporting also sends #reset and then #show, and clears the box. ShowSettings is set
         ' first so the #show reply lands in the settings box.
         SerialPort1.Write(CMDs.GetValue(3) & vbCr)
+        ShowSettingsBox.Clear()
         SerialPort1.Write(CMDs.GetValue(0) & vbCr)
 
         DataLogBox.Clear()
@@ -503,6 +513,7 @@ Public Class Form1
     ''' caller sets ShowdT before calling.
     ''' </summary>
     Private Sub GetDateTime()
+        TempBufferBox.Clear()
         SerialPort1.Write(CMDs.GetValue(7) & vbCr)
         wait(1)
         Dim data As String = TempBufferBox.Lines(0).Substring(0, 10)

@@ -44,13 +44,18 @@ Public Class SettingsTests
             form.VocalThresholdButton.PerformClick()
             Assert.True(shows("Vocal Threshold: 16383"))
             form.ResetButton.PerformClick()
-            Assert.True(shows("Steps: 0") AndAlso shows("Barks: 0"))
+            Assert.True(shows("Steps: 0") AndAlso shows("Barks: 0") AndAlso shows("Vocal Threshold: 16383"))
             Assert.Equal({"#size 20", "#show", "#weight 40", "#show", "#upper 16383", "#show", "#reset", "#show"}, board.Commands().Skip(3))
 
             form.PetHeightBox.Text = "7"
             form.GetSettingsButton.PerformClick()
             Assert.True(Board.Until(Function() board.Commands().Count = 12, 5))
             Assert.Equal("20", form.PetHeightBox.Text)
+
+            form.PetHeightBox.Text = "25"
+            form.SetHeightButton.PerformClick()
+            form.GetSettingsButton.PerformClick()
+            Assert.Equal("25", form.PetHeightBox.Text)
         End Using
     End Sub
 

@@ -2,10 +2,12 @@
 ' protocol on standard input and output (commands end in CR; start-device.sh puts it behind a pty)
 ' and keeps the board's state in memory, starting from the state file named on the command line:
 ' height, weight, vocal (upper) threshold, step and bark totals, the logged rows and the clock.
-' Each reply is written in one piece; each command it gets is reported on standard error.
+' Each line of a reply is written on its own, 20 ms after the one before, so that the program gets
+' a reply over several reads, as from a real serial port; each command is reported on standard error.
 Imports System.Globalization
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 Module Board
     Private Const Stamp = "MM/dd/yyyy HH:mm:ss"
@@ -62,9 +64,12 @@ Module Board
     End Function
 
     Private Sub Reply(text As String)
-        Dim bytes() As Byte = Encoding.ASCII.GetBytes(text)
-        Output.Write(bytes, 0, bytes.Length)
-        Output.Flush()
+        For Each line As String In Regex.Split(text, "(?<=\n)").Where(Function(part) part <> "")
+            Dim bytes() As Byte = Encoding.ASCII.GetBytes(line)
+            Output.Write(bytes, 0, bytes.Length)
+            Output.Flush()
+            Threading.Thread.Sleep(20)
+        Next
     End Sub
 
     Private Sub Take(line As String)
