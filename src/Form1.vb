@@ -265,7 +265,7 @@ Public Class Form1
         End If
 
     End Sub
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ShowLogButton.Click
+    Private Sub ShowLogButton_Click(sender As Object, e As EventArgs) Handles ShowLogButton.Click
         DisconnectButton.Visible = False
         GetSettingsButton.Visible = False
         ShowSettingsBox.Visible = False
