@@ -304,42 +304,41 @@ Public Class Form1
 
     Private Sub AnalyzeData()
         Dim data As String
-        Dim TimeCode As UInt64
-        Dim g As UInt64 = 0
-        Dim k As UInt64 = 0
+        Dim StepTotal As UInt64
+        Dim LoggedBarks As UInt64 = 0
+        Dim LoggedSteps As UInt64 = 0
 
-        Dim Steps As UInt64
         Dim BarkCount As UInt64
-        Dim StepNum As UInt64
+        Dim TotalLines As UInt64
         Dim adjSteps As UInt64
         Dim adjBarks As UInt64
         Dim LastDate As String = "11/01/2018 00:00:00"
 
 
         data = ShowSettingsBox.Lines(2)
-        TimeCode = CInt(data.Substring(data.IndexOf(":") + 1, (data.Length - (data.IndexOf(":") + 1))))
+        StepTotal = CInt(data.Substring(data.IndexOf(":") + 1, (data.Length - (data.IndexOf(":") + 1))))
         data = ShowSettingsBox.Lines(3)
         BarkCount = CInt(data.Substring(data.IndexOf(":") + 1, (data.Length - (data.IndexOf(":") + 1))))
 
         ' With no rows, the full totals become the appended row, stamped with the default
         ' LastDate.
         If DataLogBox.Lines.Count > 0 Then
-            StepNum = DataLogBox.Lines.Count - 1
+            TotalLines = DataLogBox.Lines.Count - 1
 
             ' Rows have a fixed layout: steps in chars 0-3, barks in 24-31, and the stamp from 52
             ' to the end as MM/dd/yyyy HH:mm:ss. The last entry of Lines is not read.
-            For i As UInt64 = 0 To StepNum - 1
+            For i As UInt64 = 0 To TotalLines - 1
                 data = DataLogBox.Lines(i)
-                g = g + CInt(data.Substring(24, 8))
-                k = k + CInt(data.Substring(0, 4))
+                LoggedBarks = LoggedBarks + CInt(data.Substring(24, 8))
+                LoggedSteps = LoggedSteps + CInt(data.Substring(0, 4))
                 LastDate = data.Substring(52, data.Length - 52)
-                Dim datetosetp As DateTime = DateTime.ParseExact(LastDate, "MM/dd/yyyy HH:mm:ss", Nothing)
-                LastDate = datetosetp.ToString("MM/dd/yyy HH:mm:ss")
+                Dim stamp As DateTime = DateTime.ParseExact(LastDate, "MM/dd/yyyy HH:mm:ss", Nothing)
+                LastDate = stamp.ToString("MM/dd/yyy HH:mm:ss")
             Next
-            adjSteps = TimeCode - k
-            adjBarks = BarkCount - g
+            adjSteps = StepTotal - LoggedSteps
+            adjBarks = BarkCount - LoggedBarks
         Else
-            adjSteps = TimeCode
+            adjSteps = StepTotal
             adjBarks = BarkCount
         End If
         If adjBarks > 0 Or adjSteps > 0 Then
@@ -404,33 +403,32 @@ Public Class Form1
     Private Sub ButtonExport_Click(sender As Object, e As EventArgs) Handles ButtonExport.Click
         Dim FileName As String = "Pet_Monitor_Log.csv"
 
-        Dim fields() As String
         Dim time As String
         Dim data As String
         Dim steps As String
         Dim barks As String
-        Dim TimeCode As UInt64
-        Dim datetosetp As DateTime
+        Dim TotalLines As UInt64
+        Dim stamp As DateTime
 
         If DataLogBox.Lines.Count > 0 Then
 
-            TimeCode = DataLogBox.Lines.Count - 1
+            TotalLines = DataLogBox.Lines.Count - 1
             Dim OutputString As String = "Date,Time,Steps,Barks" + Environment.NewLine
             ' The path is relative to the working directory, and AppendAllText adds to any earlier
             ' file. Each export adds another header and its rows.
             System.IO.File.AppendAllText(FileName, OutputString, Encoding.UTF8)
 
-            For i As UInt64 = 0 To TimeCode - 1
+            For i As UInt64 = 0 To TotalLines - 1
                 data = DataLogBox.Lines(i)
                 barks = data.Substring(24, 8)
                 steps = data.Substring(0, 4)
 
                 time = data.Substring(52, data.Length - 52)
-                datetosetp = DateTime.ParseExact(time, "MM/dd/yyyy HH:mm:ss", Nothing)
-                time = datetosetp.ToString("HH:mm:ss")
-                Dim spectime As String = datetosetp.ToString("MM/dd/yyyy")
+                stamp = DateTime.ParseExact(time, "MM/dd/yyyy HH:mm:ss", Nothing)
+                time = stamp.ToString("HH:mm:ss")
+                Dim logDate As String = stamp.ToString("MM/dd/yyyy")
 
-                OutputString = spectime + "," + time + "," + steps + "," + barks + Environment.NewLine
+                OutputString = logDate + "," + time + "," + steps + "," + barks + Environment.NewLine
                 System.IO.File.AppendAllText(FileName, OutputString, Encoding.UTF8)
 
             Next
@@ -462,11 +460,11 @@ Public Class Form1
         CloseButton.Visible = False
         ButtonExport.Visible = False
 
-        Dim Xdata As String
+        Dim data As String
         Dim Steps As String
         Dim barks As String
         Dim time As String
-        Dim TimeCode As Date
+        Dim stamp As Date
         If DataLogBox.Lines.Count > 0 Then
 
             ' The series are cleared first so that opening the chart again does not add the points
@@ -477,12 +475,12 @@ Public Class Form1
 
 
             For i As UInt64 = 0 To TotalLines - 1
-                Xdata = DataLogBox.Lines(i)
-                barks = Xdata.Substring(24, 8)
-                Steps = Xdata.Substring(0, 4)
-                time = Xdata.Substring(52, Xdata.Length - 52)
-                TimeCode = DateTime.ParseExact(time, "MM/dd/yyyy HH:mm:ss", Nothing)
-                time = TimeCode.ToString("MM/dd/yyyy HH:mm:ss")
+                data = DataLogBox.Lines(i)
+                barks = data.Substring(24, 8)
+                Steps = data.Substring(0, 4)
+                time = data.Substring(52, data.Length - 52)
+                stamp = DateTime.ParseExact(time, "MM/dd/yyyy HH:mm:ss", Nothing)
+                time = stamp.ToString("MM/dd/yyyy HH:mm:ss")
                 Chart1.Series("Barks").Points.AddXY(time, barks)
                 Chart1.Series("Steps").Points.AddXY(time, Steps)
             Next
@@ -517,12 +515,12 @@ Public Class Form1
         SerialPort1.Write(CMDs.GetValue(7) & vbCr)
         wait(1)
         Dim data As String = TempBufferBox.Lines(0).Substring(0, 10)
-        Dim datetosetp As DateTime
-        datetosetp = DateTime.ParseExact(data, "MM/dd/yyyy", Nothing)
-        DateText.Text = datetosetp.ToString("MM/dd/yyyy")
+        Dim stamp As DateTime
+        stamp = DateTime.ParseExact(data, "MM/dd/yyyy", Nothing)
+        DateText.Text = stamp.ToString("MM/dd/yyyy")
         data = TempBufferBox.Lines(0).Substring(11, 8)
-        datetosetp = DateTime.ParseExact(data, "HH:mm:ss", Nothing)
-        TimeText.Text = datetosetp.ToString("HH:mm:ss")
+        stamp = DateTime.ParseExact(data, "HH:mm:ss", Nothing)
+        TimeText.Text = stamp.ToString("HH:mm:ss")
 
     End Sub
     ''' <summary>
