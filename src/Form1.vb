@@ -528,14 +528,14 @@ Public Class Form1
     ''' does not parse, it is sent as typed.
     ''' </summary>
     Private Sub SetDateTimeButton_Click(sender As Object, e As EventArgs) Handles SetDateTimeButton.Click
-        Dim TimeFormats() As String = {"M/d/yyyy", "MM/d/yyyy", "MM/dd/yyyy", "M/dd/yyyy"}
-        Dim SetTimeFormats() As String = {"H:m:s", "H:mm:s", "H:m:ss", "H:mm:ss", "HH:mm:ss", "HH:m:s", "HH:mm:s", "HH:m:ss", "H:m:s AM", "H:mm:s AM", "H:m:ss AM", "H:mm:ss AM", "HH:mm:ss AM", "HH:m:s AM", "HH:mm:s AM", "HH:m:ss AM", "H:m:s am", "H:mm:s am", "H:m:ss am", "H:mm:ss am", "HH:mm:ss am", "HH:m:s am", "HH:mm:s am", "HH:m:ss am", "H:m:s PM", "H:mm:s PM", "H:m:ss PM", "H:mm:ss PM", "HH:mm:ss PM", "HH:m:s PM", "HH:mm:s PM", "HH:m:ss PM", "H:m:s pm", "H:mm:s pm", "H:m:ss pm", "H:mm:ss pm", "HH:mm:ss pm", "HH:m:s pm", "HH:mm:s pm", "HH:m:ss pm", "H:m:s A", "H:mm:s A", "H:m:ss A", "H:mm:ss A", "HH:mm:ss A", "HH:m:s A", "HH:mm:s A", "HH:m:ss A", "H:m:s a", "H:mm:s a", "H:m:ss a", "H:mm:ss a", "HH:mm:ss a", "HH:m:s a", "HH:mm:s a", "HH:m:ss a", "H:m:s PM", "H:mm:s P", "H:m:ss P", "H:mm:ss P", "HH:mm:ss P", "HH:m:s P", "HH:mm:s P", "HH:m:ss P", "H:m:s p", "H:mm:s p", "H:m:ss p", "H:mm:ss p", "HH:mm:ss p", "HH:m:s p", "HH:mm:s p", "HH:m:ss p"}
+        Dim DateFormats() As String = {"M/d/yyyy", "MM/d/yyyy", "MM/dd/yyyy", "M/dd/yyyy"}
+        Dim TimeFormats() As String = {"H:m:s", "H:mm:s", "H:m:ss", "H:mm:ss", "HH:mm:ss", "HH:m:s", "HH:mm:s", "HH:m:ss", "H:m:s AM", "H:mm:s AM", "H:m:ss AM", "H:mm:ss AM", "HH:mm:ss AM", "HH:m:s AM", "HH:mm:s AM", "HH:m:ss AM", "H:m:s am", "H:mm:s am", "H:m:ss am", "H:mm:ss am", "HH:mm:ss am", "HH:m:s am", "HH:mm:s am", "HH:m:ss am", "H:m:s PM", "H:mm:s PM", "H:m:ss PM", "H:mm:ss PM", "HH:mm:ss PM", "HH:m:s PM", "HH:mm:s PM", "HH:m:ss PM", "H:m:s pm", "H:mm:s pm", "H:m:ss pm", "H:mm:ss pm", "HH:mm:ss pm", "HH:m:s pm", "HH:mm:s pm", "HH:m:ss pm", "H:m:s A", "H:mm:s A", "H:m:ss A", "H:mm:ss A", "HH:mm:ss A", "HH:m:s A", "HH:mm:s A", "HH:m:ss A", "H:m:s a", "H:mm:s a", "H:m:ss a", "H:mm:ss a", "HH:mm:ss a", "HH:m:s a", "HH:mm:s a", "HH:m:ss a", "H:m:s PM", "H:mm:s P", "H:m:ss P", "H:mm:ss P", "HH:mm:ss P", "HH:m:s P", "HH:mm:s P", "HH:m:ss P", "H:m:s p", "H:mm:s p", "H:m:ss p", "H:mm:ss p", "HH:mm:ss p", "HH:m:s p", "HH:mm:s p", "HH:m:ss p"}
 
 
         Dim PM As Short
         Dim provider As CultureInfo = CultureInfo.InvariantCulture
         Dim dateresult As DateTime
-        If DateTime.TryParseExact(DateText.Text, TimeFormats, provider,
+        If DateTime.TryParseExact(DateText.Text, DateFormats, provider,
             DateTimeStyles.None, dateresult) Then
             DateText.Text = dateresult.ToString("MM/dd/yyyy")
         End If
@@ -546,7 +546,7 @@ Public Class Form1
             TimeText.Text = (Convert.ToString(PM) + TimeText.Text.Substring(TimeText.Text.IndexOf(":"), TimeText.Text.Length - 2))
         End If
 
-        If DateTime.TryParseExact(TimeText.Text, SetTimeFormats, provider,
+        If DateTime.TryParseExact(TimeText.Text, TimeFormats, provider,
             DateTimeStyles.None, dateresult) Then
             TimeText.Text = dateresult.ToString("HH:mm:ss")
         End If
