@@ -186,7 +186,7 @@ Public Class Form1
 
         'Handle data Version Box
         If ShowVer = True Then
-            If Me.TempBufferBox.InvokeRequired Then
+            If Me.MonitorVersion.InvokeRequired Then
                 Dim x As New SetTextCallback(AddressOf ReceivedText)
                 Me.Invoke(x, New Object() {(text)})
             Else
